@@ -1,0 +1,3 @@
+Public Class PLAN_KeHoachTuan
+    Public ID_kh_tuan, ID_kh, Tuan As Integer
+End Class
