@@ -13,7 +13,7 @@ Namespace Global.TELVILIOConnect
         Public Shared Sub Excute(ByVal procName As String, ByVal args As DynamicParameters)
             Call New SqlConnection(ConnectionString).Execute(procName, args, commandType:=CommandType.StoredProcedure)
         End Sub
-        ''' <summary>Returns the procedure's ReturnValue parameter name.</summary>
+        ''' <summary>Returns the value of the ReturnValue parameter name.</summary>
         Public Shared Function ExcuteScalar(ByVal procName As String, ByVal args As DynamicParameters, ByVal name As String) As Integer
             Excute(procName, args)
             Return args.Get(Of Integer)(name)
